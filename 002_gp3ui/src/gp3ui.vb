@@ -127,7 +127,7 @@ Public Class gp3ui
     End Sub
 
     Public Sub SetText(ByVal c As Control, ByVal vtext As String, ByVal xtra As String, ByVal cb As SetTextCallback)
-        If c.InvokeRequired Then
+        If main.InvokeRequired Then
             ' Reads complete on a pool thread, so the update is marshalled to the UI thread.
             main.Invoke(cb, c, vtext, xtra)
         Else
@@ -171,6 +171,7 @@ Public Class gp3ui
         ' This rejects both a missing colon and an empty tag.
         If i <= 0 Then
             'not a good command, ignore
+            StartRead()
             Exit Sub
         End If
 
