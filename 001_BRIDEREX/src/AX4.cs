@@ -42,6 +42,21 @@ namespace BRIDEREX
     }
 
     /// <summary>
+    /// Unadvises every sink helper by its cookie and lets go of the connection point; nothing is
+    /// held before Init has run.
+    /// </summary>
+    public void Finalize()
+    {
+      if (this.m_ConnectionPoint == null)
+        return;
+      foreach (__GP3IO_SinkHelper helper in this.m_aEventSinkHelpers)
+        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+      Marshal.ReleaseComObject(this.m_ConnectionPoint);
+      this.m_ConnectionPoint = null;
+      this.m_aEventSinkHelpers = null;
+    }
+
+    /// <summary>
     /// Init must run before any sink is advised; until it does, the connection point and the helper
     /// list are both null.
     /// </summary>
