@@ -50,9 +50,9 @@ Public Class Form1Tests
         Assert.Equal(msg, Encoding.ASCII.GetString(buf, 0, got))
     End Sub
 
-    ' Runs the form's messages until cond holds or two seconds pass.
-    Private Shared Function WaitFor(ByVal cond As Func(Of Boolean)) As Boolean
-        Dim until = DateTime.Now.AddSeconds(2)
+    ' Runs the form's messages until cond holds or the time passes.
+    Private Shared Function WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal seconds As Double = 2) As Boolean
+        Dim until = DateTime.Now.AddSeconds(seconds)
         Do Until cond() OrElse DateTime.Now > until
             Application.DoEvents()
             Threading.Thread.Sleep(10)
@@ -89,22 +89,23 @@ Public Class Form1Tests
         Dim s = Connect()
         Send(s, "T:0.2345")
         Assert.True(WaitFor(Function() form.Label1.Visible AndAlso form.Label1.Text = "23.5"))
+        ' Label2 comes after the LEDs in the form's controls, so it is the last to change.
         Send(s, "dig:5")
-        Assert.True(WaitFor(Function() form.Label2.Visible AndAlso form.led2.Checked))
-        Assert.Equal("5", form.Label2.Text.TrimEnd(ChrW(0)))
+        Assert.True(WaitFor(Function() form.Label2.Visible AndAlso form.Label2.Text.TrimEnd(ChrW(0)) = "5"))
         Assert.True(form.LED0.Checked)
+        Assert.True(form.led2.Checked)
         Assert.False(form.led1.Checked)
 
         For Each bad In {"garbage", ":5", "nope:1"}
             Send(s, bad)
-            WaitFor(Function() False)
+            WaitFor(Function() False, 0.3)
         Next
         Assert.Equal("23.5", form.Label1.Text)
         Assert.True(form.led2.Checked)
 
         Send(s, "dig:3")
-        Assert.True(WaitFor(Function() form.led1.Checked))
-        Assert.Equal("3", form.Label2.Text.TrimEnd(ChrW(0)))
+        Assert.True(WaitFor(Function() form.Label2.Text.TrimEnd(ChrW(0)) = "3"))
+        Assert.True(form.led1.Checked)
         Assert.False(form.led2.Checked)
     End Sub
 
