@@ -161,6 +161,8 @@ Public Class gp3ui
             End If
 
         Catch ex As Exception
+            ' The link was closed under the read (disconnect); no new read is started.
+            Exit Sub
         End Try
 
         frm = main
