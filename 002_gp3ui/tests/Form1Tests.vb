@@ -18,13 +18,13 @@ Public Class Form1Tests
     End Sub
 
     ' File > Connect; GP3EZ's end checks for the version query, answers it and is returned.
-    Private Function Connect(Optional ByVal reply As String = ":7") As NetworkStream
+    Private Function Connect() As NetworkStream
         gp3ez.Start()
         Dim accepted = Task.Run(Function()
                                     Dim s As NetworkStream = gp3ez.AcceptTcpClient().GetStream()
                                     s.ReadTimeout = 5000
                                     Expect(s, ":0")
-                                    Send(s, reply)
+                                    Send(s, ":7")
                                     Return s
                                 End Function)
         form.ConnectToolStripMenuItem.PerformClick()

@@ -28,7 +28,7 @@ typedef struct { void **vtbl; Board *board; } Face; /* one interface pointer of 
 struct Board {
   Face io, v0;
   int refs;
-  short commport;
+  short CommPort;
   int tris, pins, counter;
   VBOOL led, portopen, ready, errflag, justify, clkx2;
   short cselect;
@@ -41,6 +41,8 @@ struct Board {
 #define BIT(pin) (1u << PIN(pin))
 #define LOG(...) (fprintf(stderr, __VA_ARGS__), fputc('\n', stderr))
 
+static uint32_t AddRef(Face *self) { return __atomic_add_fetch(&B->refs, 1, __ATOMIC_SEQ_CST); }
+
 static HRESULT QueryInterface(Face *self, const GUID *iid, void **out)
 {
   if (!memcmp(iid, &IID_IUnknown, sizeof(GUID)) || !memcmp(iid, &IID__GP3IO, sizeof(GUID)))
@@ -51,11 +53,9 @@ static HRESULT QueryInterface(Face *self, const GUID *iid, void **out)
     *out = NULL;
     return E_NOINTERFACE;
   }
-  __atomic_add_fetch(&B->refs, 1, __ATOMIC_SEQ_CST);
+  AddRef(self);
   return S_OK;
 }
-
-static uint32_t AddRef(Face *self) { return __atomic_add_fetch(&B->refs, 1, __ATOMIC_SEQ_CST); }
 
 static uint32_t Release(Face *self)
 {
@@ -80,6 +80,7 @@ static void setpins(Board *b, int pins)
 #define PROP(name, type)                                                                              \
   static HRESULT get_##name(Face *self, type *v) { LOG("get_" #name "()"); *v = B->name; return S_OK; } \
   static HRESULT put_##name(Face *self, type v) { LOG("put_" #name "(%d)", v); B->name = v; return S_OK; }
+PROP(CommPort, short)
 PROP(tris, int)
 PROP(led, VBOOL)
 PROP(portopen, VBOOL)
@@ -87,8 +88,6 @@ PROP(counter, int)
 PROP(ready, VBOOL)
 PROP(errflag, VBOOL)
 
-static HRESULT get_CommPort(Face *self, short *v) { LOG("get_CommPort()"); *v = B->commport; return S_OK; }
-static HRESULT put_CommPort(Face *self, short v) { LOG("put_CommPort(%d)", v); B->commport = v; return S_OK; }
 static HRESULT get_pins(Face *self, int *v) { LOG("get_pins()"); *v = B->pins; return S_OK; }
 static HRESULT put_pins(Face *self, int v) { LOG("put_pins(%d)", v); setpins(B, v); return S_OK; }
 static HRESULT get_eeprom(Face *self, int add, int *v) { LOG("get_eeprom(%d)", add); *v = B->eeprom[add & 255]; return S_OK; }
