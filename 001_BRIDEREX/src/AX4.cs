@@ -35,17 +35,22 @@ namespace BRIDEREX
 
     public void Dispose()
     {
-      // Calls the finalizer body directly, then suppresses the runtime finalizer so the same
+      // Runs the finalizer's cleanup directly, then suppresses the runtime finalizer so the same
       // cleanup is not run a second time when the object is collected.
-      this.Finalize();
+      this.Cleanup();
       GC.SuppressFinalize(this);
+    }
+
+    ~__GP3IO_EventProvider()
+    {
+      this.Cleanup();
     }
 
     /// <summary>
     /// Unadvises every sink helper by its cookie and lets go of the connection point; nothing is
     /// held before Init has run.
     /// </summary>
-    public void Finalize()
+    private void Cleanup()
     {
       if (this.m_ConnectionPoint == null)
         return;

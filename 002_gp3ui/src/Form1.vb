@@ -35,6 +35,11 @@ Public Class Form1
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim b As Button
         b = CType(sender, Button)
+        ' GP3EZ may have closed the link since Connect; then the button goes off until the next one.
+        If Not gp3.IsConnected Then
+            b.Enabled = False
+            Exit Sub
+        End If
         gp3.sendString(CStr(b.Tag), "+")
     End Sub
 

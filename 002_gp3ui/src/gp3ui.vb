@@ -43,7 +43,9 @@ Public Class gp3ui
                 skt = Nothing
             End If
         Catch os As Exception
-            'don't care
+            'don't care that the goodbye failed, but the link is closed all the same
+            skt.Close()
+            skt = Nothing
         End Try
 
     End Sub
@@ -60,6 +62,10 @@ Public Class gp3ui
             netio.Read(buf, 0, buf.Length)
         Catch ex As Exception
             MessageBox.Show("Can't Connect: " & ex.Message())
+            ' A link that was opened but failed the version exchange is closed, so it does not
+            ' count as connected.
+            If skt IsNot Nothing Then skt.Close()
+            skt = Nothing
             Exit Sub
         End Try
 

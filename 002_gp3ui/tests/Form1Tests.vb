@@ -110,10 +110,16 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub PushMeSendsIn1()
+    Public Sub PushMeSendsIn1AndTurnsOffOnceTheLinkIsClosed()
         Dim s = Connect()
         form.Button1.PerformClick()
         Expect(s, "in1:+")
+
+        ' When GP3EZ closes the link, the next push turns the button off instead of writing.
+        s.Close()
+        Assert.True(WaitFor(Function() Not Gp3().IsConnected))
+        form.Button1.PerformClick()
+        Assert.False(form.Button1.Enabled)
     End Sub
 
     <Fact>
