@@ -22,15 +22,13 @@ Public Class gp3ui
     End Property
 
     Private Sub StartRead()
-        Dim cb As AsyncCallback = AddressOf callback
-
         ' Clear the buffer so a shorter message is not followed by leftover bytes from an earlier,
         ' longer one.
         For i = 0 To buf.Length - 1
             buf(i) = 0
         Next
 
-        netio.BeginRead(buf, 0, buf.Length, cb, VariantType.Null)
+        netio.BeginRead(buf, 0, buf.Length, AddressOf callback, Nothing)
     End Sub
 
     Public Sub disconnect()
