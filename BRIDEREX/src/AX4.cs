@@ -72,7 +72,7 @@ namespace BRIDEREX
       // FindConnectionPoint reports an unknown interface by its HRESULT, which the runtime turns
       // into a COMException, so a container lacking this event interface fails here.
       this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out pCP);
-      this.m_ConnectionPoint = (IConnectionPoint) pCP;
+      this.m_ConnectionPoint = pCP;
       // Each advised sink helper is kept in this list, so its cookie is still available when the
       // same sink is later unadvised.
       this.m_aEventSinkHelpers = new ArrayList();
@@ -88,7 +88,7 @@ namespace BRIDEREX
   /// ComSourceInterfaces names __GP3IO as the outgoing event interface, which is what ties the
   /// board's notifications to the __GP3IO_Event members this class implements.
   /// </summary>
-  [ComImport, Guid("474294D7-B7FE-41B4-8134-19C43A867C0C"), ClassInterface((short) 0), TypeLibType((short) 0x20), ComSourceInterfaces("BRIDEREX.__GP3IO\0\0")]
+  [ComImport, Guid("474294D7-B7FE-41B4-8134-19C43A867C0C"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FControl), ComSourceInterfaces("BRIDEREX.__GP3IO\0\0")]
   public class GP3IOClass : _GP3IO, GP3IO, __GP3IO_Event
   {
     // Methods
@@ -143,7 +143,7 @@ namespace BRIDEREX
   /// errflag) that _GP3IO does not declare; their DispIds start at 0x68030000 and stay apart from
   /// the method range.
   /// </summary>
-  [ComImport, Guid("6798DAC6-565F-4554-B9CC-A964A8252E52"), TypeLibType((short) 0x10)]
+  [ComImport, Guid("6798DAC6-565F-4554-B9CC-A964A8252E52"), TypeLibType(TypeLibTypeFlags.FHidden)]
   public interface GP3IO___v0
   {
     [DispId(0x68030008)]
@@ -156,12 +156,12 @@ namespace BRIDEREX
     /// IndexerName gives the indexer the name eeprom, so COM clients see it as a property that
     /// takes the address argument.
     /// </summary>
-    [System.Runtime.CompilerServices.IndexerName("eeprom"), DispId(0x68030005)]
-    int this[[In] int @add] { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030005), TypeLibFunc((short) 0x400)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030005), TypeLibFunc((short) 0x400)] [param: In] set; }
+    [IndexerName("eeprom"), DispId(0x68030005)]
+    int this[[In] int @add] { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030005), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030005), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable)] [param: In] set; }
     [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030012)]
     bool ok();
     [DispId(0x68030004)]
-    bool led { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030004), TypeLibFunc((short) 0x400)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030004), TypeLibFunc((short) 0x400)] [param: In] set; }
+    bool led { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030004), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030004), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable)] [param: In] set; }
     [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030013)]
     int a2d([In] int pin);
     [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030014)]
@@ -187,13 +187,13 @@ namespace BRIDEREX
     [DispId(0x68030003)]
     bool portopen { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030003)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030003)] [param: In] set; }
     [DispId(0x68030002)]
-    int counter { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short) 0x400), DispId(0x68030002)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030002), TypeLibFunc((short) 0x400)] [param: In] set; }
+    int counter { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable), DispId(0x68030002)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x68030002), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable)] [param: In] set; }
     [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030022)]
     void setcounter([In] short prescale, [In] bool countmode);
     [DispId(0x68030001)]
-    bool ready { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short) 0x400), DispId(0x68030001)] get; [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short) 0x400), DispId(0x68030001)] [param: In] set; }
+    bool ready { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable), DispId(0x68030001)] get; [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable), DispId(0x68030001)] [param: In] set; }
     [DispId(0x68030000)]
-    bool errflag { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short) 0x400), DispId(0x68030000)] get; [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc((short) 0x400), DispId(0x68030000)] [param: In] set; }
+    bool errflag { [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable), DispId(0x68030000)] get; [MethodImpl(MethodImplOptions.InternalCall), TypeLibFunc(TypeLibFuncFlags.FNonBrowsable), DispId(0x68030000)] [param: In] set; }
     [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030023)]
     void resetall();
     [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030024)]
@@ -210,7 +210,7 @@ namespace BRIDEREX
   /// _GP3IO declares only methods; the properties exist on GP3IO___v0 alone, so code holding this
   /// interface cannot reach the port or EEPROM settings.
   /// </summary>
-  [ComImport, Guid("663A7EB2-9BD3-4E37-B9EE-81E130AD0575"), TypeLibType((short) 0x10d0)]
+  [ComImport, Guid("663A7EB2-9BD3-4E37-B9EE-81E130AD0575"), TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
   public interface _GP3IO
   {
     /// <summary>
